@@ -159,8 +159,8 @@ Module basRegistry
     End Function
     Private Function Associer(ByRef AdApp As String, ByRef AdIcon As String, ByRef Extention As Object, ByRef NomDuFichier As String) As Boolean
 
-        ' On any error the function returns False, and the remaining writes are skipped. Keys
-        ' already written stay in the registry.
+        ' On any error a message shows it, the function returns False, and the remaining writes are
+        ' skipped. Keys already written stay in the registry.
         On Error GoTo fin
 
         Dim ws
@@ -181,9 +181,9 @@ Module basRegistry
         ExtentionTmp = "HKEY_CLASSES_ROOT\" & NomDuFichier & "\"
         ws.RegWrite(ExtentionTmp, NomDuFichier & " General", "REG_SZ")
         ws.RegWrite(ExtentionTmp & "DefaultIcon\", AdIcon, "REG_SZ")
-        ' The quotes keep an application path with spaces intact. The shell replaces %1 with the
-        ' path of the file being opened.
-        ws.RegWrite(ExtentionTmp & "Shell\open\command\", """" & AdApp & """ %1", "REG_SZ")
+        ' The quotes keep the application's path and the opened file's path (%1) intact when they
+        ' hold spaces. The shell replaces %1 with the path of the file being opened.
+        ws.RegWrite(ExtentionTmp & "Shell\open\command\", """" & AdApp & """ ""%1""", "REG_SZ")
 
         ' This tells the shell that file associations changed, so icons and the open command take
         ' effect without logging off.
@@ -192,7 +192,7 @@ Module basRegistry
         Associer = True
         Exit Function
 fin:
-
+        MsgBox("ERREUR D'ASSOCIATION DES TYPES DE FICHIERS" & CrLf & CrLf & "Classe : " & NomDuFichier & CrLf & CrLf & Err.Description, MsgBoxStyle.Critical, "Erreur d'écriture de la Base des registres")
     End Function
     Public Sub Inserer()
         Dim Adapp, AdIcon As String

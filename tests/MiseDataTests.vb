@@ -69,7 +69,7 @@ Public Class MiseDataTests
             Next
             Assert.AreEqual("1" & vbLf & Classes(i) & " General" & vbLf, Valeur("HKEY_CLASSES_ROOT\" & Classes(i) & "\@"))
             Assert.AreEqual("1" & vbLf & Dossier & "\" & Icones(i) & vbLf, Valeur("HKEY_CLASSES_ROOT\" & Classes(i) & "\DefaultIcon\@"))
-            Assert.AreEqual("1" & vbLf & """" & Dossier & "\WinEleve.exe"" %1" & vbLf, Valeur("HKEY_CLASSES_ROOT\" & Classes(i) & "\Shell\open\command\@"))
+            Assert.AreEqual("1" & vbLf & """" & Dossier & "\WinEleve.exe"" ""%1""" & vbLf, Valeur("HKEY_CLASSES_ROOT\" & Classes(i) & "\Shell\open\command\@"))
         Next
     End Sub
 End Class
