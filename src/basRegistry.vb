@@ -92,17 +92,17 @@ Module basRegistry
 
         Handle = HandleReel(HKeyParam)
 
-        Res = RegCreateKeyEx(Handle, Path, 0, Nothing, 0, KEY_ALL_ACCESS, 0, hKey, Disp)
+        Res = RegCreateKeyEx(Handle, Path, 0, Nothing, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0, hKey, Disp)
         vRet = EcritureValeurReg(hKey, Key, TypeSetting, Setting)
 
         'Fermeture du Registre
         lResult = RegCloseKey(hKey)
 
         ' If both the creation and the write fail, only the creation error code is shown.
-        If Res <> 0 Then 'Erreur dans l'ouverture de la base des registres
+        If Res <> ERROR_SUCCESS Then 'Erreur dans l'ouverture de la base des registres
             Msg = "ERREUR DE CREATION DE CLEF" & CrLf & CrLf & "Clef : " & Path & "\" & Key & CrLf & CrLf & "Code d'erreur : " & CStr(Res)
             MsgBox(Msg, MsgBoxStyle.Critical, "Erreur d'écriture de la Base des registres")
-        ElseIf vRet <> 0 Then 'Erreur dans l'écriture de la clef
+        ElseIf vRet <> ERROR_SUCCESS Then 'Erreur dans l'écriture de la clef
             Msg = "ERREUR D'ECRITURE DE CLEF" & CrLf & CrLf & "Clef : " & Path & "\" & Key & CrLf & CrLf & "Code d'erreur : " & CStr(vRet)
             MsgBox(Msg, MsgBoxStyle.Critical, "Erreur d'écriture de la Base des registres")
         End If

@@ -12,7 +12,7 @@ Public Class WshShell
         ' backslash, empty here: the key's default value.
         Racine = InStr(Name, "\")
         Fin = InStrRev(Name, "\")
-        Res = RegCreateKeyEx([Enum].Parse(GetType(hKeyNames), Left(Name, Racine - 1)), Mid(Name, Racine + 1, Fin - Racine - 1), 0, Nothing, 0, KEY_ALL_ACCESS, 0, hKey, Disp)
+        Res = RegCreateKeyEx([Enum].Parse(GetType(hKeyNames), Left(Name, Racine - 1)), Mid(Name, Racine + 1, Fin - Racine - 1), 0, Nothing, REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0, hKey, Disp)
         If Res = ERROR_SUCCESS Then
             Donnees = Value & vbNullChar
             Res = RegSetValueExString(hKey, Mid(Name, Fin + 1), 0, [Enum].Parse(GetType(RegTypeNames), Type), Donnees, Len(Donnees))
