@@ -82,11 +82,9 @@ Module basRegistry
 
     Public Sub EcritureRegistre(ByRef HKeyParam As hKeyNames, ByRef Path As String, ByRef Key As String, ByRef TypeSetting As RegTypeNames, ByRef Setting As Object)
         Dim Res As Integer, hKey As Integer, Msg As String
-        Dim lResult As Integer
         Dim Disp As Integer
         Dim vRet As Integer, Handle As Integer
 
-        lResult = 0
         Disp = 0
         vRet = 0
 
@@ -96,7 +94,7 @@ Module basRegistry
         vRet = EcritureValeurReg(hKey, Key, TypeSetting, Setting)
 
         'Fermeture du Registre
-        lResult = RegCloseKey(hKey)
+        RegCloseKey(hKey)
 
         ' If both the creation and the write fail, only the creation error code is shown.
         If Res <> ERROR_SUCCESS Then 'Erreur dans l'ouverture de la base des registres
