@@ -163,7 +163,7 @@ Module basRegistry
 
         Dim ws
         Dim i As Object
-        Dim ExtentionTmp As String
+        Dim ClefClasse As String
 
         ws = CreateObject("Wscript.Shell")
 
@@ -176,12 +176,12 @@ Module basRegistry
             ws.RegWrite("HKEY_CLASSES_ROOT\." & Extention(i) & "\", NomDuFichier, "REG_SZ")
         Next
 
-        ExtentionTmp = "HKEY_CLASSES_ROOT\" & NomDuFichier & "\"
-        ws.RegWrite(ExtentionTmp, NomDuFichier & " General", "REG_SZ")
-        ws.RegWrite(ExtentionTmp & "DefaultIcon\", AdIcon, "REG_SZ")
+        ClefClasse = "HKEY_CLASSES_ROOT\" & NomDuFichier & "\"
+        ws.RegWrite(ClefClasse, NomDuFichier & " General", "REG_SZ")
+        ws.RegWrite(ClefClasse & "DefaultIcon\", AdIcon, "REG_SZ")
         ' The quotes keep the application's path and the opened file's path (%1) intact when they
         ' hold spaces. The shell replaces %1 with the path of the file being opened.
-        ws.RegWrite(ExtentionTmp & "Shell\open\command\", """" & AdApp & """ ""%1""", "REG_SZ")
+        ws.RegWrite(ClefClasse & "Shell\open\command\", """" & AdApp & """ ""%1""", "REG_SZ")
 
         ' This tells the shell that file associations changed, so icons and the open command take
         ' effect without logging off.
