@@ -52,10 +52,10 @@ Module basRegistry
         REG_RESOURCE_REQUIREMENTS_LIST = (10)
     End Enum
 
+    ''' <summary>
+    ''' Predefined root handles. As Integer they are negative values.
+    ''' </summary>
     Public Enum hKeyNames
-        ''' <summary>
-        ''' Predefined root handles. As Integer they are negative values.
-        ''' </summary>
         HKEY_CLASSES_ROOT = &H80000000
         HKEY_CURRENT_USER = &H80000001
         HKEY_LOCAL_MACHINE = &H80000002
