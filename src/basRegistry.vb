@@ -105,7 +105,7 @@ Module basRegistry
             MsgBox(Msg, MsgBoxStyle.Critical, "Erreur d'écriture de la Base des registres")
         End If
     End Sub
-    Private Function EcritureValeurReg(ByVal HKey As Integer, ByRef sValueName As String, ByRef lType As Integer, ByRef vValue As Object) As Integer
+    Friend Function EcritureValeurReg(ByVal HKey As Integer, ByRef sValueName As String, ByRef lType As Integer, ByRef vValue As Object) As Integer
         Dim Res As Integer
         ' Any type other than REG_SZ or REG_DWORD writes nothing and returns 0, so the caller
         ' shows no error.
